@@ -8,7 +8,7 @@ Public Class InternetProcessStartUrlCommnad
                    System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name,
                    "Pone en marcha la Uri recibida a través del parámetro, la idea es que sea una canción")
     End Sub
-    Private Sub cmdExecute(ByVal parameter As Object)
+    Private Shared Sub cmdExecute(ByVal parameter As Object)
         If parameter IsNot Nothing Then
             Dim s As String = TryCast(parameter, String)
             If Not s Is Nothing Then
@@ -21,8 +21,7 @@ Public Class InternetProcessStartUrlCommnad
         End If
     End Sub
 
-    Private ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             Dim bResult As Boolean = False
             Dim s As String = TryCast(parameter, String)
             ' Anything that is not a String disables the command.
@@ -37,8 +36,7 @@ Public Class InternetProcessStartUrlCommnad
                 Return False
             End If
             Return bResult
-        End Get
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If Not _disposedValue Then

@@ -10,7 +10,7 @@ Public Class TextBoxBorrarElContenidoCommand
                    "Borra el contenido de texto de un control textBox pasado por parámetro")
     End Sub
     ' https://stackoverflow.com/questions/35389555/viewmodel-control-textbox-from-command
-    Private Sub cmdExecute(ByVal parameter As Object)
+    Private Shared Sub cmdExecute(ByVal parameter As Object)
         If parameter IsNot Nothing Then
             Dim txtBox As TextBox = TryCast(parameter, TextBox)
             If Not txtBox Is Nothing Then
@@ -26,8 +26,7 @@ Public Class TextBoxBorrarElContenidoCommand
     ''' Enabled only when the parameter is a TextBox holding at least one character. Nothing, or any
     ''' other type, gives False.
     ''' </summary>
-    Private ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             Dim bResult As Boolean = False
             If parameter IsNot Nothing Then
                 Dim txtBox As TextBox = TryCast(parameter, TextBox)
@@ -38,8 +37,7 @@ Public Class TextBoxBorrarElContenidoCommand
                 End If
             End If
             Return bResult
-        End Get
-    End Property
+    End Function
 
 
     ''' <summary>
@@ -61,7 +59,7 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
                    "Copiar todo el contenido del textBox en el portapapeles")
     End Sub
     ' https://stackoverflow.com/questions/35389555/viewmodel-control-textbox-from-command
-    Private Sub cmdExecute(ByVal parameter As Object)
+    Private Shared Sub cmdExecute(ByVal parameter As Object)
         If parameter IsNot Nothing Then
             Dim txtBox As TextBox = TryCast(parameter, TextBox)
             If Not txtBox Is Nothing Then
@@ -88,8 +86,7 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
     ''' </summary>
     ''' <param name="parameter"></param>
     ''' <returns></returns>
-    Private ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             Dim bResult As Boolean = False
             If parameter IsNot Nothing Then
                 Dim txtBox As TextBox = TryCast(parameter, TextBox)
@@ -100,8 +97,7 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
                 End If
             End If
             Return bResult
-        End Get
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If Not _disposedValue Then
@@ -121,7 +117,7 @@ Public NotInheritable Class TextBoxLoadNombreFicheroCommand
                     New System.Windows.Input.KeyGesture(System.Windows.Input.Key.A, System.Windows.Input.ModifierKeys.Control, "Examinar disco [Ctrl+A]"))
     End Sub
     ' https://stackoverflow.com/questions/35389555/viewmodel-control-textbox-from-command
-    Private Sub cmdExecute(ByVal parameter As Object)
+    Private Shared Sub cmdExecute(ByVal parameter As Object)
         If parameter IsNot Nothing Then
             Dim txtBox As TextBox = TryCast(parameter, TextBox)
             If Not txtBox Is Nothing Then
@@ -152,12 +148,10 @@ Public NotInheritable Class TextBoxLoadNombreFicheroCommand
         End If
     End Sub
     ' https://stackoverflow.com/questions/35389555/viewmodel-control-textbox-from-command
-    Private ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             ' Always enabled, even for a non-TextBox parameter, which cmdExecute then ignores.
             Return True
-        End Get
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If Not _disposedValue Then

@@ -69,15 +69,13 @@ Namespace My
         ''' <summary>
         ''' Representa el formulario de aplicación.
         ''' </summary>
-        <Global.Microsoft.VisualBasic.MyGroupCollection("System.Windows.Window", "Create__Instance__", "Dispose__Instance__", "My.MyWpfExtenstionModule.Windows")> _
         <Global.System.Runtime.CompilerServices.CompilerGenerated()> _
         <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> _
         Friend NotInheritable Class MyWindows
 
             ''' <summary>
-            ''' The compiler fills the group named in MyGroupCollection through Create__Instance__
-            ''' and Dispose__Instance__, so those method names must stay as written. One field
-            ''' caches each window type.
+            ''' Each window property below goes through Create__Instance__ and Dispose__Instance__.
+            ''' One field caches each window type.
             ''' </summary>
             <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> _
             Public m_MainWindow As MainWindow

@@ -5,7 +5,7 @@ Imports System.Windows.Controls
 
 Namespace Util
 Friend NotInheritable Class CadenaNombreDirectorioValidationRule
-  Inherits ValidationRule
+  Inherits System.Windows.Controls.ValidationRule
 
   Public Overrides Function Validate(ByVal value As Object, ByVal cultureInfo As CultureInfo) As ValidationResult
     ' Nothing fails validation outright instead of being treated as an empty name.

@@ -72,7 +72,7 @@ Namespace Util.Interfaces
 		''' </summary>
 		Private Property ParentDescripcion As String
 
-		Private Property ValorErrorFileInfo As IO.FileInfo
+		Private Property ValorErrorFileInfo As System.IO.FileInfo
 
 
 		Private Property ValorErrorException As Exception
@@ -132,7 +132,7 @@ Namespace Util.Interfaces
 			Get
 				' One line per entry: product name left-aligned in 30 columns, validity, file name
 				' in 36 columns, then the short text.
-				Using stwDescripcionMultilinea As IO.StringWriter = New IO.StringWriter(CultureInfo.CurrentCulture)
+				Using stwDescripcionMultilinea As System.IO.StringWriter = New System.IO.StringWriter(CultureInfo.CurrentCulture)
 
 					' ParentProductName must not be Nothing here. The public constructors store
 					' String.Empty for blank input, but the protected constructor leaves it unset.
@@ -416,7 +416,7 @@ Namespace Util.Interfaces
 				Case Else
 					campoEventLogEntryType = EventLogEntryType.Error
 					campoIsValid = False
-					Using stwErrornException As IO.StringWriter = New IO.StringWriter(CultureInfo.CurrentCulture)
+					Using stwErrornException As System.IO.StringWriter = New System.IO.StringWriter(CultureInfo.CurrentCulture)
 						stwErrornException.WriteLine("----")
 						stwErrornException.WriteLine("### ERROR ### ")
 						' The "u" pattern is a sortable universal date and time, for example

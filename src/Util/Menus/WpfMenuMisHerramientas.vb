@@ -31,6 +31,12 @@ Namespace Util.Menus
             WpfLanzarNavegador.TryLanzarNavegadorPorDefecto()
         End Sub
 
+        ''' <summary>
+        ''' No hay ventana de opciones: nada que hacer. CanExecute mantiene el menú deshabilitado.
+        ''' </summary>
+        Public Shared Sub AccionMenuHerramientasOpciones()
+        End Sub
+
     End Class
 
 End Namespace

@@ -150,7 +150,7 @@ Namespace Util.Rules
 
             'Pido el nombre del directorio y luego compruebo que existe
             'Si el string es muy corto, tipo x:\ , no hay que hacerle el ckeck si esta directorio existe.
-            Dim nombreJustoDirectorio As String = IO.Path.GetDirectoryName(paramNombreFicheroString)
+            Dim nombreJustoDirectorio As String = System.IO.Path.GetDirectoryName(paramNombreFicheroString)
             ' For example, "C:\fotos\a.jpg" gives "C:\fotos" (length 8), which is checked.
             ' "C:\a.jpg" gives "C:\" (length 3), which is skipped as a drive root. A bare name
             ' gives "" and is skipped too.
