@@ -131,7 +131,7 @@ Public Class ColecccionDeFotos
                                 ' Generar la imagen miniatura
                                 calculadorDeMiniaturas.Execute(convertHelper.NombreFicheroFileInfo)
                                 If calculadorDeMiniaturas.HasErrors Then
-                                    Log.WriteEntry(convertHelper.EventLogEntryType, convertHelper.ErrorDescripcionCortaToInfomes)
+                                    Log.WriteEntry(calculadorDeMiniaturas.EventLogEntryType, calculadorDeMiniaturas.ErrorDescripcionCortaToInfomes)
                                 End If
                                 ' The image is added even when the thumbnail step reported errors.
                                 datosImagen.ImagenMiniatura = calculadorDeMiniaturas.GetImagenMiniatura

@@ -225,7 +225,8 @@ Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandle
     End Property
 
     ''' <summary>
-    ''' Only the copy constructor in this file assigns the field.
+    ''' The file's creation time, read when the item is made from a path; the copy constructor
+    ''' copies it.
     ''' </summary>
     Public ReadOnly Property FechaCreacionImagen As DateTime
         Get
@@ -295,6 +296,7 @@ Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandle
     ''' </summary>
     Public Sub New(paramNombreFicheroString As String)
         NombreFicheroString = paramNombreFicheroString
+        campoFechaCreacionImagen = File.GetCreationTime(paramNombreFicheroString)
     End Sub
     ''' <summary>
     ''' Copies fields, caches included, so the copy needs no recomputation. The thumbnail
