@@ -338,21 +338,23 @@ Namespace LayerModeloVista
         End Property
 
         ''' <summary>
-        ''' Copia cada foto con su nombre nuevo al directorio de copia, o la renombra en su carpeta.
-        ''' Ningún fichero existente se sobrescribe: el destino es siempre un nombre libre.
+        ''' Copia cada foto de la previsualización con su nombre nuevo al directorio de copia, o la
+        ''' renombra en su carpeta. Ningún fichero existente se sobrescribe: el destino es siempre
+        ''' un nombre libre.
         ''' </summary>
         Public Sub BotonAceptarCmdExecute()
-            Me.CargaElListBoxDeNombresModificados()
             Dim fotosRenombradas As Integer = Me.campoFotosSeleccionadas.Count
 
             For Each foto As StringImagen In Me.campoFotosSeleccionadas
+                ' Una foto que ya se llama así se queda como está en su carpeta.
+                If Not Me.CopiarNombre AndAlso String.Equals(foto.NombreConExtensionNuevo, foto.NombreConExtension) Then Continue For
+
+                Dim carpetaDestino As String = If(Me.CopiarNombre, Me.NombreDirectorioCopia, foto.Ruta)
+                Dim destino As FileInfo = Util.IO.UtilCopiaNombreDeFicheros.ObtenerNombreUnicoEnDirectorio(
+                    New FileInfo(Path.Combine(carpetaDestino, foto.NombreConExtensionNuevo)))
                 If Me.CopiarNombre Then
-                    Dim destino As FileInfo = Util.IO.UtilCopiaNombreDeFicheros.ObtenerNombreUnicoEnDirectorio(
-                        New FileInfo(Path.Combine(Me.NombreDirectorioCopia, foto.NombreConExtensionNuevo)))
                     File.Copy(foto.NombreFicheroString, destino.FullName)
-                ElseIf String.Equals(foto.NombreConExtensionNuevo, foto.NombreConExtension) = False Then
-                    Dim destino As FileInfo = Util.IO.UtilCopiaNombreDeFicheros.ObtenerNombreUnicoEnDirectorio(
-                        New FileInfo(Path.Combine(foto.Ruta, foto.NombreConExtensionNuevo)))
+                Else
                     File.Move(foto.NombreFicheroString, destino.FullName)
                     foto.NombreFicheroString = destino.FullName
                 End If

@@ -88,6 +88,13 @@ Public Class RenombrarTests
             Assert.True(IO.File.Exists(IO.Path.Combine(carpeta.Ruta, "x.jpg")))
             Assert.Equal("003", modeloVista.NumeroDeSecuencia)
             Assert.All(coleccion, Sub(foto) Assert.Equal(StringImagen.NULL, foto.NombreConExtensionNuevo))
+
+            ' Otra vez con el mismo número: la foto ya se llama así y se queda como está.
+            coleccion(0).IsSelected = True
+            modeloVista.NumeroDeSecuencia = "001"
+            modeloVista.BotonAceptarCmdExecute()
+            Assert.Equal(IO.Path.Combine(carpeta.Ruta, "2016_12_25_001_BasilicaPilar.JPG"), coleccion(0).NombreFicheroString)
+            Assert.True(IO.File.Exists(coleccion(0).NombreFicheroString))
         End Using
     End Sub
 
