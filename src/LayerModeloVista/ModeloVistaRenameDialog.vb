@@ -243,15 +243,15 @@ Namespace LayerModeloVista
         Private Function FotosSeleccionadasEnOrden() As List(Of StringImagen)
             If Me.campoColeccionFotos Is Nothing Then Return New List(Of StringImagen)
 
-            Dim fotos As IEnumerable(Of StringImagen) = Me.campoColeccionFotos.ItemsIsSeleccionados
+            ' None deja el orden de la propia colección (Ordenar como en la ventana principal).
+            Dim criterio As OrdenarFotosPorE = OrdenarFotosPorE.None
             If Me.OrdenarPorNombreArchivo Then
-                fotos = FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, OrdenarFotosPorE.NombreCompleto, Data.SqlClient.SortOrder.Ascending).
-                    Where(Function(registro As StringImagen) registro.IsSelected)
+                criterio = OrdenarFotosPorE.NombreCompleto
             ElseIf Me.OrdenarPorFechaHoraToma Then
-                fotos = FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, OrdenarFotosPorE.ExifFechaTomaImagen, Data.SqlClient.SortOrder.Ascending).
-                    Where(Function(registro As StringImagen) registro.IsSelected)
+                criterio = OrdenarFotosPorE.ExifFechaTomaImagen
             End If
-            Return fotos.ToList
+            Return FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, criterio, Data.SqlClient.SortOrder.Ascending).
+                Where(Function(registro As StringImagen) registro.IsSelected).ToList
         End Function
 
         ''' <summary>
