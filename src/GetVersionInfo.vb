@@ -115,9 +115,8 @@ Public Class GetVersionInfo
         Dim fc = fechPr.AddDays(ddiass)
 
 #End Region
-        ' MajorRevision is the upper 16 bits of Revision, so any Revision below 65536 shows as 0.
-        ' Version 3.1.6000.20000 gives "3.0".
-        _VersionDosCifras = String.Format("{0}.{1}", vers.Major, vers.MajorRevision)
+        ' Major and Minor: version 3.1.6000.20000 gives "3.1".
+        _VersionDosCifras = String.Format("{0}.{1}", vers.Major, vers.Minor)
         ' Built from the numeric parts, so the separator is always "/" and the fields are
         ' zero-padded whatever the current culture, e.g. 2016/06/05.
         _FechaCompilacion = String.Format("{0:0000}/{1:00}/{2:00}", fc.Year, fc.Month, fc.Day)

@@ -22,11 +22,12 @@ Public Class MetadatosExif
     End Sub
     ''' <summary>
     ''' Opens the image only to reach its metadata. DelayCreation postpones decoding the pixels, and
-    ''' the frame itself is not kept; only its BitmapMetadata is stored.
+    ''' the frame itself is not kept; only its BitmapMetadata is stored. OnLoad reads the file
+    ''' into memory and closes it here, so the file can be moved or renamed afterwards.
     ''' </summary>
     Public Sub New(imageUri As Uri)
         ' Create new BitmapFrame
-        Dim origFrame As BitmapFrame = BitmapFrame.Create(imageUri, BitmapCreateOptions.DelayCreation, BitmapCacheOption.None)
+        Dim origFrame As BitmapFrame = BitmapFrame.Create(imageUri, BitmapCreateOptions.DelayCreation, BitmapCacheOption.OnLoad)
         ' Get metadata
         _metadatos = CType(origFrame.Metadata, BitmapMetadata)
 
@@ -57,8 +58,8 @@ Public Class MetadatosExif
 
     Public ReadOnly Property DocumentName As ExifTag
         Get
-            ' Tags 269 to 306 are read from this path, while 33432 and higher are read from the
-            ' subifd path. Moving a tag to the other path changes whether it is found.
+            ' Tags 269 to 306 and 33432 are read from this path, while 33434 and higher are read
+            ' from the subifd path. Moving a tag to the other path changes whether it is found.
             Dim queried As Object = QueryMetadata("/app1/ifd/exif:{uint=269}")
             If (Not queried Is Nothing) Then
                 ' String tags are cast directly. A value stored as a non-string type throws
@@ -175,8 +176,7 @@ Public Class MetadatosExif
                     value = "Unknown"
                 Else
                     Select Case sn
-                        ' This numbering differs from FocalPlaneResolutionUnit, where 1 means
-                        ' inches.
+                        ' FocalPlaneResolutionUnit uses the same codes, plus 4 and 5.
                         Case 1 : value = "Ninguno"
                         Case 2 : value = "Pulgadas"
                         Case 3 : value = "Centímetros"
@@ -217,9 +217,9 @@ Public Class MetadatosExif
 
     Public ReadOnly Property Copyright As ExifTag
         Get
-            ' From here on, tags are read from the subifd path, not from the path used for tags
-            ' 269 to 306.
-            Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=33432}")
+            ' Copyright sits in the main image directory, like tags 269 to 306. From here on, the
+            ' other tags are read from the subifd path.
+            Dim queried As Object = QueryMetadata("/app1/ifd/exif:{uint=33432}")
             If (Not queried Is Nothing) Then
                 Return New ExifTag(33432, "Exif.Image.Copyright", "Copyright information", DirectCast(queried, String))
             Else
@@ -419,10 +419,10 @@ Public Class MetadatosExif
         Get
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37382}")
             If (Not queried Is Nothing) Then
-                If (queried.GetType() Is GetType(System.Int64)) Then
-                    Dim ui As System.Int64 = CType(queried, System.Int64)
-                    Dim val As New ValorExifRational(ui)
-                    ' Shown without rounding, as the plain quotient of the signed rational.
+                If (queried.GetType() Is GetType(System.UInt64)) Then
+                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
+                    Dim val As New ValorExifURational(ui)
+                    ' Shown without rounding, as the plain quotient of the unsigned rational.
                     Dim dn As Double = val.ToDouble
                     Return New ExifTag(37382, "Exif.Image.SubjectDistance", "Distancia de toma.", dn.ToString)
                 End If
@@ -525,8 +525,8 @@ Public Class MetadatosExif
                         Case 7 : value = "Disparado, retorno detectado"
                         Case 8 : value = "On, no disparado"
                         Case 9 : value = "On, Disparado"
-                        Case 13 : value = "On, no retorno detectada"
-                        Case 15 : value = "Disparado, retorno detectado"
+                        Case 13 : value = "On, Disparado, no se detectó retorno"
+                        Case 15 : value = "On, Disparado, retorno detectado"
                         Case 16 : value = "Off, no disparado"
                         Case 20 : value = "Off, no disparado, no se detectó retorno"
                         Case 24 : value = "Auto, no disparado"
@@ -638,13 +638,12 @@ Public Class MetadatosExif
                     value = "Unknown"
                 Else
                     Select Case sn
-                        ' This numbering differs from ResolutionUnit, where 2 means inches and 3
-                        ' means centimetres.
-                        Case 0 : value = "Ninguno"
-                        Case 1 : value = "Pulgadas (inches)"
-                        Case 2 : value = "Centímetros (cm)"
-                        Case 3 : value = "Milímetros (mm)"
-                        Case 4 : value = "Micrómetros (um)"
+                        ' Same codes as ResolutionUnit: 2 means inches and 3 centimetres.
+                        Case 1 : value = "Ninguno"
+                        Case 2 : value = "Pulgadas (inches)"
+                        Case 3 : value = "Centímetros (cm)"
+                        Case 4 : value = "Milímetros (mm)"
+                        Case 5 : value = "Micrómetros (um)"
                         Case Else : value = "Desconocido"
                     End Select
                 End If

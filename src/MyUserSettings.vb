@@ -104,13 +104,13 @@ Public Class MyUserSettings
     ''' </summary>
     <Global.System.Configuration.UserScopedSettingAttribute(),
     Global.System.Configuration.SettingsDescriptionAttribute("Valor de la propiedad [Background] del formulario "),
-    Global.System.Configuration.DefaultSettingValueAttribute("System.Windows.Media.Colors")>
-    Public Property WindowBackgroundColor() As System.Windows.Media.Colors
+    Global.System.Configuration.DefaultSettingValueAttribute("White")>
+    Public Property WindowBackgroundColor() As System.Windows.Media.Color
         Get
-            Dim retObj As System.Windows.Media.Colors = CType(Me("WindowBackgroundColor"), System.Windows.Media.Colors)
+            Dim retObj As System.Windows.Media.Color = CType(Me("WindowBackgroundColor"), System.Windows.Media.Color)
             Return retObj
         End Get
-        Set(ByVal value As System.Windows.Media.Colors)
+        Set(ByVal value As System.Windows.Media.Color)
             Me("WindowBackgroundColor") = value
         End Set
     End Property

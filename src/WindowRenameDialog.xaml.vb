@@ -92,7 +92,7 @@ Public Class WindowRenameDialog
 
             DatosVentanaSettings.WindowTopMost = Me.Topmost
 
-            DatosVentanaSettings.WindowState = Me.WindowState
+            DatosVentanaSettings.WindowState = If(Me.WindowState = Windows.WindowState.Minimized, Windows.WindowState.Normal, Me.WindowState)
 
 
             'Controles propios de la ventana

@@ -22,10 +22,10 @@ Public Class WindowVisorImagenDialog
         trasladar = New TranslateTransform()
         escalar = New ScaleTransform()
         transformGroup = New TransformGroup()
-        ' Translation is applied before scaling, so the pan offset is multiplied by the zoom; at
-        ' zoom 2 a 10-pixel drag moves the picture 20 pixels.
-        transformGroup.Children.Add(trasladar)
+        ' Scaling is applied before translation, so the pan offset is not multiplied by the zoom
+        ' and the picture follows the pointer at any zoom.
         transformGroup.Children.Add(escalar)
+        transformGroup.Children.Add(trasladar)
         Me.imageMostrada.RenderTransform = transformGroup
     End Sub
 

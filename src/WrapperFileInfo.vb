@@ -72,9 +72,9 @@ Public Class WrapperFileInfo
                 Return String.Empty
             End If
             Dim strNombreExtTemp = Me._objFileInfoContenido.Extension
-            ' FileInfo.Extension includes the dot or is empty. A file with no extension therefore
-            ' gives "." here, and NombreConExtension then ends in a dot, e.g. "leeme.".
-            If strNombreExtTemp.StartsWith(".") = False Then
+            ' FileInfo.Extension includes the dot or is empty. A file with no extension gives ""
+            ' here, so NombreConExtension matches the real name, e.g. "leeme".
+            If strNombreExtTemp.Length > 0 AndAlso strNombreExtTemp.StartsWith(".") = False Then
                 strNombreExtTemp = "." & strNombreExtTemp
             End If
             Return strNombreExtTemp

@@ -73,9 +73,10 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
                     ' SelectAll must come before Copy, because Copy takes only the selected text.
                     txtBox.SelectAll()
                     txtBox.Copy()
+                    ' The caret goes first: setting it last would collapse the restored selection.
+                    txtBox.CaretIndex = iCaret
                     txtBox.SelectionStart = iStart
                     txtBox.SelectionLength = iLength
-                    txtBox.CaretIndex = iCaret
                 End If
             End If
         End If

@@ -81,7 +81,8 @@ Public Class WindowPrincipal
             End If
 
             appVentanaSettings.WindowTopMost = Me.Topmost
-            appVentanaSettings.WindowState = Me.WindowState
+            ' A minimized window is saved as Normal, so the next launch does not start minimized.
+            appVentanaSettings.WindowState = If(Me.WindowState = WindowState.Minimized, WindowState.Normal, Me.WindowState)
 
             appVentanaSettings.Save()
         Catch ex As Exception

@@ -89,9 +89,8 @@ Public Class ColecccionDeFotos
             ' Borrado previo de los elementos que hubiera en la colección
             If (Me.Count > 0) Then
                 Log.WriteEntry(Diagnostics.EventLogEntryType.Information, $" - [Paso previo] Borrado de [{Me.Count}] registros existentes en la colección")
-                ' Clearing the underlying Items list raises no CollectionChanged event. Only the
-                ' later Add calls notify the views.
-                Me.Items.Clear()
+                ' Clear raises a Reset CollectionChanged event, so bound views drop the old items.
+                Me.Clear()
             End If
 
             ' [Inicio] Obtener como cadena de texto

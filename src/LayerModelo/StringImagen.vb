@@ -267,10 +267,10 @@ Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandle
     Public ReadOnly Property Extension As String
         Get
             ' Path.GetExtension already includes the dot (".jpg"). It returns "" when there is no
-            ' extension, and then the prefix turns it into ".", so "C:\Fotos\foto" gives "foto.".
+            ' extension, and that stays "", so "C:\Fotos\foto" gives "foto".
             If campoExtension.Length = 0 AndAlso String.IsNullOrWhiteSpace(Me.NombreFicheroString) = False Then
                 campoExtension = Path.GetExtension(Me.NombreFicheroString)
-                If campoExtension.StartsWith(".") = False Then
+                If campoExtension.Length > 0 AndAlso campoExtension.StartsWith(".") = False Then
                     campoExtension = "." & campoExtension
                 End If
             End If

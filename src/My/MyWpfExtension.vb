@@ -117,8 +117,7 @@ Namespace My
                     ' The field is ThreadStatic and starts as Nothing on every thread, so the
                     ' table is created here the first time each thread needs it.
                     If s_WindowBeingCreated IsNot Nothing Then
-                        ' This class never removes a recorded type. On the same thread, any later
-                        ' call that has to build a T again also throws here.
+                        ' A type stays recorded only while its constructor runs.
                         If s_WindowBeingCreated.ContainsKey(GetType(T)) Then
                             Throw New Global.System.InvalidOperationException("The window cannot be accessed via My.Windows from the Window constructor.")
                         End If
@@ -129,7 +128,11 @@ Namespace My
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
                     ' The New constraint allows this call. The caller stores the result in its own
                     ' field; this method does not.
-                    Return New T()
+                    Try
+                        Return New T()
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 Else
                     ' An existing window is returned as it is, even if it has already been closed.
                     ' WPF will not show a closed window again.
