@@ -50,8 +50,45 @@ Public Class CargaCarpetaTests
                 tipoMime.Execute(IO.Path.Combine(carpeta.Ruta, "falta.jpg"))
                 Assert.False(tipoMime.IsImagen)
                 Assert.True(tipoMime.HasErrors)
+                Assert.Single(tipoMime.GetErrors(Nothing))
             End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MimeTypeImage_SinProblemasNoDaErroresYUnaRutaNoValidaNoEsImagen()
+        Using carpeta As New CarpetaTemporal
+            Using tipoMime As New Util.Net.MimeTypeImage
+                Assert.False(tipoMime.CanExecute(Nothing))
+                tipoMime.Execute(carpeta.CrearFichero("foto.jpg"))
+                Assert.Null(tipoMime.GetErrors(Nothing))
+
+                tipoMime.Execute(carpeta.Ruta & "/fo" & ChrW(0) & "to.jpg")
+                Assert.False(tipoMime.IsImagen)
+                Assert.True(tipoMime.HasErrors)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MimeTypeImage_UnaImagenLoEsTambienEnCulturaTurca()
+        Dim culturaAnterior As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+        Using carpeta As New CarpetaTemporal
+            Using tipoMime As New Util.Net.MimeTypeImage
+                Try
+                    Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+                    tipoMime.Execute(carpeta.CrearFichero("FOTO.GIF"))
+                    Assert.True(tipoMime.IsImagen)
+                Finally
+                    Globalization.CultureInfo.CurrentCulture = culturaAnterior
+                End Try
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MimeType_ExtensionesDeCincoLetras()
+        Assert.Equal("application/java", Util.Net.MimeType.GetMimeType(New IO.FileInfo("Programa.class")))
     End Sub
 
     <Fact>
@@ -66,7 +103,27 @@ Public Class CargaCarpetaTests
                 reglas.Execute(IO.Path.Combine(carpeta.Ruta, "falta.jpg"))
                 Assert.True(reglas.HasErrors OrElse reglas.HasWarning)
                 Assert.Null(reglas.NombreFicheroFileInfo)
+
+                ' La raíz de la unidad no tiene directorio padre.
+                reglas.Execute(IO.Path.GetPathRoot(carpeta.Ruta))
+                Assert.True(reglas.HasErrors)
+                Assert.Null(reglas.NombreFicheroFileInfo)
             End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Hecha con el constructor sin parámetros de la base.
+    ''' </summary>
+    Private Class ErroresSinNombreDeProducto
+        Inherits Util.Interfaces.ImplementacionINotifyDataErrorInfoSencilla2017
+    End Class
+
+    <Fact>
+    Public Sub ErroresSencillos_InformeCortoSinNombreDeProducto()
+        Using errores As New ErroresSinNombreDeProducto
+            errores.ErrorAdd(Util.Interfaces.ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.FileNotFoundException)
+            Assert.StartsWith(" | IsValid = False ; Error = FileNotFoundException", errores.ErrorDescripcionCortaToInfomes)
         End Using
     End Sub
 
@@ -83,9 +140,13 @@ Public Class CargaCarpetaTests
 
             Using log As New Util.Log.LogSencillo2016(ficheroLog)
                 log.WriteEntry("segunda carga")
+                ' Un texto directo mayor que el búfer, y otra entrada justo después.
+                log.WriteLine(New String("x"c, 1000000))
+                log.WriteEntry("tras el texto directo")
             End Using
             Assert.Contains("primera carga", IO.File.ReadAllText(IO.Path.Combine(carpeta.Ruta, "ProcesoUpdatePath_Back.Log")))
             Assert.DoesNotContain("primera carga", IO.File.ReadAllText(ficheroLog.FullName))
+            Assert.Contains(New String("x"c, 1000000) & Environment.NewLine & "|", IO.File.ReadAllText(ficheroLog.FullName))
         End Using
     End Sub
 

@@ -19,6 +19,31 @@ Public Class ProgramaTests
     End Sub
 
     <Fact>
+    Public Sub WaitSeconds_LaRespuestaCambiaUnaVezYPreguntarNoCambiaLaEspera()
+        Using espera As New Util.Fechas.WaitSeconds(0.5)
+            Dim avisos As Integer = 0
+            Dim preguntarOtraVez As Func(Of Boolean) = Function() espera.CanExecute()
+            ' Cada aviso vuelve a preguntar, como hace un enlace de comando; el límite evita la pila sin fin.
+            AddHandler espera.CanExecuteChanged, Sub(sender, e)
+                                                     avisos += 1
+                                                     If avisos < 3 Then preguntarOtraVez()
+                                                 End Sub
+            Assert.True(espera.CanExecute())
+            Assert.Equal(1, avisos)
+
+            avisos = 0
+            preguntarOtraVez = Function() espera.CanExecute(-1)
+            Assert.False(espera.CanExecute(-1))
+            Assert.Equal(1, avisos)
+            Assert.Equal(500L, espera.PeriodoEsperaEnMilisegundos)
+
+            espera.Execute(0.001)
+            Assert.Equal(0.001, espera.PeriodoEsperaEnSegundos)
+            Assert.Equal(1L, espera.PeriodoEsperaEnMilisegundos)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InternetProcessStartUrlCommnad_SoloSeHabilitaConUnaUriAbsoluta()
         Using comando As New InternetProcessStartUrlCommnad
             Assert.True(comando.CanExecute("https://es.wikipedia.org/"))

@@ -117,6 +117,24 @@ Public Class RenombrarTests
     End Sub
 
     <Fact>
+    Public Sub Errores_VariosMensajesDeUnaPropiedadYSuBorrado()
+        Dim modeloVista As New ModeloVistaRenameDialog
+        Dim avisos As New List(Of String)
+        AddHandler modeloVista.ErrorsChanged, Sub(sender, e) avisos.Add(e.PropertyName)
+        modeloVista.NotifyDataErrorInfoAddUnError("vacío", "ParteCentro")
+        modeloVista.NotifyDataErrorInfoAddUnError("con barra", "ParteCentro")
+        Assert.Equal({"vacío", "con barra"}, modeloVista.GetErrors(Nothing).Cast(Of String)())
+        Assert.Equal("vacío" & Environment.NewLine & "con barra", modeloVista.NotifyDataErrorInfoToListaErrores("ParteCentro"))
+
+        ' Un juego nuevo de errores sin ParteCentro avisa de que ParteCentro ya no tiene errores.
+        avisos.Clear()
+        modeloVista.NotifyDataErrorInfoToListaErrores = New Dictionary(Of String, String) From {{"NumeroDeSecuencia", "[1a]"}}
+        Assert.Contains("ParteCentro", avisos)
+        Assert.Null(modeloVista.GetErrors("ParteCentro"))
+        Assert.Equal({"[1a]"}, modeloVista.GetErrors("NumeroDeSecuencia").Cast(Of String)())
+    End Sub
+
+    <Fact>
     Public Sub Alertas_BloqueanAceptar()
         Using carpeta As New CarpetaTemporal
             Dim modeloVista As New ModeloVistaRenameDialog

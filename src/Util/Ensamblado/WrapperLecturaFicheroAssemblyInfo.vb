@@ -119,7 +119,7 @@ Namespace Util.Ensamblado
         ''' </summary>
         Public ReadOnly Property AssemblyFileVersion() As String
             Get
-                Return AccesoFileVersionInfo.ProductVersion
+                Return AccesoFileVersionInfo.FileVersion
             End Get
         End Property
 

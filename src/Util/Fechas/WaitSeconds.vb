@@ -138,8 +138,8 @@ Public Class WaitSeconds
 
   ''' <summary>
   ''' Not part of ICommand. Raises CanExecuteChanged from inside the query whenever the answer
-  ''' differs from the last one, so a handler that queries again gets the same answer and no second
-  ''' event.
+  ''' differs from the last one. The answer is stored first, so a handler that queries again gets
+  ''' the same answer and no second event.
   ''' </summary>
   Public Function CanExecute() As Boolean
     Dim result As Boolean = False
@@ -147,9 +147,9 @@ Public Class WaitSeconds
       result = True
     End If
     If (result <> _canExecuteOld) Then
+      _canExecuteOld = result
       RaiseEvent CanExecuteChanged(Me, New EventArgs())
     End If
-    _canExecuteOld = result
     Return result
   End Function
 
@@ -164,17 +164,15 @@ Public Class WaitSeconds
       Dim result As Boolean = False
       Dim newValue As Double = 0.0
       newValue = ConvertirValorObjetoEnDouble(parameter)
-      ' Writes the milliseconds straight from the parameter and skips the setter. There is no
-      ' negative check, and PeriodoEsperaEnSegundos keeps its old value. A negative or Nothing
-      ' parameter just makes the result False.
-      Me._periodoEsperaEnMilisegundos = ConvertirPeriodoEsperaEnMilisegundos(newValue)
-      If _periodoEsperaEnMilisegundos > 0 Then
+      ' Only answers for the parameter: the configured wait is left as it is. A negative or
+      ' Nothing parameter just makes the result False.
+      If ConvertirPeriodoEsperaEnMilisegundos(newValue) > 0 Then
         result = True
       End If
       If (result <> _canExecuteOld) Then
+        _canExecuteOld = result
         RaiseEvent CanExecuteChanged(Me, New EventArgs())
       End If
-      _canExecuteOld = result
       Return result
     Catch ex As Exception
       Throw
@@ -199,6 +197,7 @@ Public Class WaitSeconds
     ' The parameter replaces the stored period, so a later parameterless Execute waits for this
     ' value.
     If CanExecute(parameter) Then
+      Me.PeriodoEsperaEnSegundos = ConvertirValorObjetoEnDouble(parameter)
       WaitMiliSeconds(Me.PeriodoEsperaEnMilisegundos)
     End If
   End Sub

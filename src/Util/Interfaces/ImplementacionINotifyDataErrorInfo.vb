@@ -133,19 +133,21 @@ Namespace Util.Interfaces
             Return unaListaDeErrores
          End If
 
+         ' A property with several messages gets them all, one per line.
          For Each unError In _diccionarioErrores
-            Dim unNombreDePropiedad = unError.Key
-            For Each mensajeDelError In unError.Value
-               unaListaDeErrores.Add(unNombreDePropiedad, mensajeDelError)
-            Next
+            unaListaDeErrores.Add(unError.Key, String.Join(Environment.NewLine, unError.Value))
          Next
 
          Return unaListaDeErrores
       End Function
 
       Private Sub NotifyDataErrorInfoSetListaErrores(listaErrores As Dictionary(Of String, String))
-         ' Clearing raises no ErrorsChanged. Only properties in the new set get an event.
-         _diccionarioErrores.Clear()
+         ' Every property that loses its errors gets an event, then those in the new set.
+         SyncLock _lockDiccionarioErrores
+            Dim propiedadesBorradas As New List(Of String)(_diccionarioErrores.Keys)
+            _diccionarioErrores.Clear()
+            propiedadesBorradas.ForEach(AddressOf OnErrorsChanged)
+         End SyncLock
 
          If listaErrores Is Nothing OrElse listaErrores.Count = 0 Then
             Exit Sub
@@ -192,9 +194,8 @@ Namespace Util.Interfaces
       Public Function GetErrors(propertyName As String) As System.Collections.IEnumerable Implements INotifyDataErrorInfo.GetErrors
          ' es una propiedad cualquiera?
          If String.IsNullOrEmpty(propertyName) Then
-            ' A null or empty name asks for object-level errors. This returns each property's list
-            ' of messages, not the messages themselves.
-            Return _diccionarioErrores.Values
+            ' A null or empty name asks for object-level errors: every message of every property.
+            Return _diccionarioErrores.Values.SelectMany(Function(mensajes) mensajes).ToList()
 
          Else
             If _diccionarioErrores.ContainsKey(propertyName) Then

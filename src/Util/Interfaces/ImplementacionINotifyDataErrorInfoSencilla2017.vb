@@ -134,8 +134,8 @@ Namespace Util.Interfaces
 				' in 36 columns, then the short text.
 				Using stwDescripcionMultilinea As System.IO.StringWriter = New System.IO.StringWriter(CultureInfo.CurrentCulture)
 
-					' ParentProductName must not be Nothing here. The public constructors store
-					' String.Empty for blank input, but the protected constructor leaves it unset.
+					' ParentProductName is never Nothing here. Every constructor stores String.Empty
+					' for a blank name.
 					If (ParentProductName.Length > 0) Then
 						stwDescripcionMultilinea.Write(" {0, -30}", ParentProductName)
 					End If
@@ -195,7 +195,8 @@ Namespace Util.Interfaces
 		''' Su principal uso es desde la clases que heredan de esta.
 		''' </remarks>
 		Protected Sub New()
-
+			' Same rule as the public constructors: no name is String.Empty.
+			ParentProductName = String.Empty
 
 		End Sub
 
@@ -587,9 +588,12 @@ Namespace Util.Interfaces
 		''' Función de la interface  
 		''' </summary>
 		Public Function GetErrors(paramPropertyName As String) As IEnumerable Implements INotifyDataErrorInfo.GetErrors
-			' paramPropertyName is ignored. Every property gets the same multiline text, or
-			' Nothing after Dispose or after a Nothing description was passed in.
-			Return Me.ErrorDescripcionMultilinea
+			' paramPropertyName is ignored. Every property gets the same multiline text as its one
+			' error, and no errors while the key is None.
+			If (Me.HasErrors = False) Then
+				Return Nothing
+			End If
+			Return New String() {Me.ErrorDescripcionMultilinea}
 		End Function
 
 

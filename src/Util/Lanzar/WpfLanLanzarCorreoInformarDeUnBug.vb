@@ -40,9 +40,9 @@ Namespace Util.Lanzar
                 Dim correoAsunto As String = String.Format("[BUG/Mejora] - {0}  {1}", titulo, version)
                 Dim correoCuerpo As String = "Escribe aquí cual es el problema o la sugerencia" + Environment.NewLine + Environment.NewLine
                 Dim correo As String = String.Empty
-                ' This builds a mailto URI with subject and body as query fields. Process.Start
-                ' hands it to the default mail handler.
-                correo = String.Format("{0}?subject={1}&body={2}", correoDestinatario, correoAsunto, correoCuerpo)
+                ' This builds a mailto URI with subject and body as percent-encoded query fields.
+                ' Process.Start hands it to the default mail handler.
+                correo = String.Format("{0}?subject={1}&body={2}", correoDestinatario, Uri.EscapeDataString(correoAsunto), Uri.EscapeDataString(correoCuerpo))
                 'Preguntar si hay conexión con Internet
                 '.Para generar un mailTo dentro del Software capturamos una Exception si NO hubiese programa
                 Dim myCheck As New Microsoft.VisualBasic.Devices.Network

@@ -106,11 +106,12 @@ Namespace Util.Lanzar
                 sw.WriteLine("</head>")
                 sw.WriteLine("<body>")
                 sw.WriteLine("<pre>")
-                ' Nothing is written as a placeholder line, so the page always has body text.
+                ' Nothing is written as a placeholder line, so the page always has body text. The
+                ' text is HTML-encoded, so markup in it is shown, not interpreted.
                 If (unTexto Is Nothing) Then
                     sw.WriteLine("Texto con valor Nothing")
                 Else
-                    sw.WriteLine(unTexto)
+                    sw.WriteLine(System.Net.WebUtility.HtmlEncode(unTexto))
                 End If
                 sw.WriteLine("</pre>")
                 sw.WriteLine("</body>")
@@ -129,8 +130,9 @@ Namespace Util.Lanzar
             Do
             Loop Until DateTime.Now >= momentoFuturo
 
-            ''Borramos el fichero temporal.
+            ''Borramos el fichero temporal, y el .tmp vacío que creó GetTempFileName.
             fileTemporal.Delete()
+            File.Delete(NombreTemporal)
 
             ' Delete(False) throws if the folder still holds other files.
             If (borrarDirectorioAlFinal) Then
@@ -138,7 +140,7 @@ Namespace Util.Lanzar
             End If
 
             ''Todo ha ido bien
-            Return New ValidationResult(False, String.Empty)
+            Return New ValidationResult(True, String.Empty)
 
         End Function
 

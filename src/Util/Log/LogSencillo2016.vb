@@ -369,11 +369,11 @@ Namespace Util.Log
 #Region "Escritura directa"
         Public Sub Write(texto As String)
             ' Writes raw text with no time prefix and no line splitting.
-            Me._SWescritor.WriteAsync(texto)
+            Me._SWescritor.Write(texto)
         End Sub
 
         Public Sub WriteLine(texto As String)
-            Me._SWescritor.WriteLineAsync(texto)
+            Me._SWescritor.WriteLine(texto)
         End Sub
 #End Region
 

@@ -141,7 +141,15 @@ Namespace Util.Net
                 Me.ErrorAdd(ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.ArgumentException, Nothing, Nothing)
                 Return Me.IsImagen
             End If
-            Dim fileInfoEntrada As New FileInfo(paramFileString)
+            ' A path the FileInfo constructor rejects, such as one with invalid characters, is logged
+            ' as not an image.
+            Dim fileInfoEntrada As FileInfo
+            Try
+                fileInfoEntrada = New FileInfo(paramFileString)
+            Catch ex As Exception
+                Me.ErrorAdd(ex, Nothing)
+                Return Me.IsImagen
+            End Try
             ' The overload resets the errors again and repeats the same start-up steps.
             Return Me.CompruebaSiEsUnaImagen(fileInfoEntrada)
         End Function
@@ -196,9 +204,9 @@ Namespace Util.Net
 
                 'Chequeamos si ha encontrado alguna imagen.
                 For Each itemSel In mycoleccionMimeTypeTemporal
-                    ' Only the main type is compared, upper-cased, so "image/jpeg" and "IMAGE/png"
-                    ' both match. The first match ends the loop.
-                    If (itemSel.TipoMimePrincipal.ToUpper = "IMAGE") Then
+                    ' Only the main type is compared, upper-cased whatever the culture, so
+                    ' "image/jpeg" and "IMAGE/png" both match. The first match ends the loop.
+                    If (itemSel.TipoMimePrincipal.ToUpperInvariant = "IMAGE") Then
                         esUnaImagen = True
                         'Con encontrar uno del vector que sea [image] Yo ya me doy por satisfecho.
                         'Aunque pudiera haber otros [image] posteriores.
@@ -270,7 +278,7 @@ Namespace Util.Net
                 End Using
                 Dim textoParaErrorEnTexto As String = String.Empty
                 textoParaErrorEnTexto = "El fichero  NO tiene extensión. NO es una imagen"
-                Me.ErrorAdd(ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.ArgumentNullException, paramFileInfo, ex2, texto1, textoParaErrorEnTexto, False)
+                Me.ErrorAdd(ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.ArgumentException, paramFileInfo, ex2, texto1, textoParaErrorEnTexto, False)
             Catch ex3 As FormatException
                 'Ocurre cuando la extensión NO esta registrada en esquema [MimeType.vb]
                 Dim texto1 As String = String.Empty
@@ -280,7 +288,7 @@ Namespace Util.Net
                     sw.WriteLine(sbar)
                     sw.WriteLine("Clase [{0}] - [{1}]", ProductName, ProductVersion)
                     sw.WriteLine(ProductDescripcion)
-                    sw.WriteLine("Error [{0}] ", KeyMensajesErrorE.ArgumentException.ToString())
+                    sw.WriteLine("Error [{0}] ", KeyMensajesErrorE.FormatException.ToString())
                     If (paramFileInfo Is Nothing = False) Then
                         sw.WriteLine("Nombre del fichero [{0}]", paramFileInfo.Name)
                     End If
@@ -292,7 +300,7 @@ Namespace Util.Net
                 End Using
                 Dim textoParaErrorEnTexto As String = String.Empty
                 textoParaErrorEnTexto = "El fichero tiene una extensión que NO esta registrada como un tipo (valido) MymeTipe. NO es una imagen"
-                Me.ErrorAdd(ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.ArgumentNullException, paramFileInfo, ex3, texto1, textoParaErrorEnTexto, False)
+                Me.ErrorAdd(ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.FormatException, paramFileInfo, ex3, texto1, textoParaErrorEnTexto, False)
                 'No ha generado ningún error. 
                 'Dejo al estado del fichero
                 'con un valor de [False] por defecto. Es decir, NO indicamos que el fichero sea una imagen
@@ -330,15 +338,14 @@ Namespace Util.Net
         ''' <param name="parameter">Path del fichero</param>
         ''' <returns>True si lo cumple el fichero (FullName)</returns>
         Public Function CanExecute(parameter As Object) As Boolean Implements ICommand.CanExecute
-            ' parameter must not be Nothing, because GetType is called on it. Only an exact String
-            ' or FileInfo type is accepted; subclasses and other types give False.
+            ' Only a String or a FileInfo is accepted; Nothing and other types give False.
             Dim seEjecutaBtn As Boolean = False
 
             'Recupero el nombre del fichero (a falta de controles más avanzados.
-            If (parameter.GetType() Is GetType(String)) Then
+            If (TypeOf parameter Is String) Then
                 seEjecutaBtn = True
             End If
-            If (parameter.GetType() Is GetType(FileInfo)) Then
+            If (TypeOf parameter Is FileInfo) Then
                 seEjecutaBtn = True
             End If
             ' The event is raised from inside CanExecute itself, and only when the answer changes

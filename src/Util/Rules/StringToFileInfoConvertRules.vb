@@ -153,8 +153,8 @@ Namespace Util.Rules
             Dim nombreJustoDirectorio As String = System.IO.Path.GetDirectoryName(paramNombreFicheroString)
             ' For example, "C:\fotos\a.jpg" gives "C:\fotos" (length 8), which is checked.
             ' "C:\a.jpg" gives "C:\" (length 3), which is skipped as a drive root. A bare name
-            ' gives "" and is skipped too.
-            If (nombreJustoDirectorio.Length > 3) Then
+            ' gives "" and a drive root itself gives Nothing; both are skipped too.
+            If (nombreJustoDirectorio IsNot Nothing AndAlso nombreJustoDirectorio.Length > 3) Then
                 Dim xtempDireccionDelFichero As New DirectoryInfo(nombreJustoDirectorio)
                 If (xtempDireccionDelFichero.Exists = False) Then
                     Me.ErrorAdd(ImplementacionINotifyDataErrorInfoSencilla2017.KeyMensajesErrorE.DirectoryNotFoundException, Nothing, Nothing)
@@ -171,10 +171,10 @@ Namespace Util.Rules
                 '	Cuando falla, porque otro usuario/proceso esta usando el fichero en cuestión,
                 '	el proceso NO abre el FileStream, y la API de FrameWork lanza un error.
                 fileInfoTemp = New FileInfo(paramNombreFicheroString)
-                ' File.Open with only a mode asks for read/write access and no sharing. It fails
-                ' if the file is missing, read-only, denied, or open in another process. This open
-                ' is the real existence and availability test.
-                fileSteamtemp = File.Open(fileInfoTemp.FullName, FileMode.Open)
+                ' Read access and no sharing: it fails if the file is missing, denied, or open in
+                ' another process, while a read-only file opens and gets its warning below. This
+                ' open is the real existence and availability test.
+                fileSteamtemp = File.Open(fileInfoTemp.FullName, FileMode.Open, FileAccess.Read, FileShare.None)
                 ' The stream is only a probe and no data is read. It is set to Nothing so Finally
                 ' does not close it a second time.
                 fileSteamtemp.Close()
@@ -212,8 +212,7 @@ Namespace Util.Rules
             Catch ex As ArgumentException
                 Me.ErrorAdd(KeyMensajesErrorE.ArgumentException, fileInfoTemp, ex)
             Catch ex As UnauthorizedAccessException
-                ' Read-only files and denied paths land here, because the open asks for write
-                ' access.
+                ' Denied paths land here.
                 Me.ErrorAdd(KeyMensajesErrorE.UnauthorizedAccessException, fileInfoTemp, ex)
             Catch ex As Security.SecurityException
                 Me.ErrorAdd(KeyMensajesErrorE.SecurityException, fileInfoTemp, ex)

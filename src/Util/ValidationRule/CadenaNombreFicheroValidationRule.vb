@@ -135,8 +135,8 @@ Namespace Util.ValidationRule
                     ' Es correcto, sigo validando
                 End If
 
-                ' Validaciones estándar del NOMBRE DE FICHERO
-                For Each caracter As Char In NombreDeFichero
+                ' Validaciones estándar del NOMBRE DE FICHERO, extensión incluida
+                For Each caracter As Char In NombreDeFichero & extension
                     ' Validar el caracter contra todos los caracteres NO Validos
                     For Each caracterNovalido As Char In Path.GetInvalidFileNameChars()
                         If caracter = caracterNovalido Then
@@ -144,7 +144,7 @@ Namespace Util.ValidationRule
                             Using sw As TextWriter = New StringWriter(cultureInfo)
                                 sw.WriteLine("El nombre del fichero tiene caracteres NO validos")
                                 sw.WriteLine("Nombre del fichero:")
-                                sw.WriteLine(" [{0}] ", NombreDeFichero)
+                                sw.WriteLine(" [{0}] ", NombreDeFichero & extension)
                                 sw.Flush()
                                 Return New ValidationResult(False, sw.ToString())
                             End Using
