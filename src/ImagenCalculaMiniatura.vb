@@ -130,7 +130,7 @@ Public Class ImagenCalculaMiniatura
             ' Fixed width of 225, independent of TamañoImagen.
             biImg.DecodePixelWidth = 225
             biImg.CacheOption = BitmapCacheOption.OnLoad
-            Dim uriLocal As New System.Uri("pack://application:,,,/02_Modelo_Layer/Modelo/images459FH4LD.png", UriKind.Absolute)
+            Dim uriLocal As New System.Uri("pack://application:,,,/LayerModelo/ImagenMiniaturaError.png", UriKind.Absolute)
             biImg.UriSource = uriLocal
             biImg.EndInit()
 
