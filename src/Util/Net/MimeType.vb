@@ -3,8 +3,8 @@ Imports System.Globalization
 Namespace Util.Net
     ''' <summary>
     ''' Holds one file and answers content-type questions about it, backed by a shared table. The
-    ''' instance lookups (gz, MimeTypes) scan the table on every access and cache nothing. The
-    ''' Shared functions can be used without an instance.
+    ''' instance lookups (CadenaMime, MimeTypes) scan the table on every access and cache nothing.
+    ''' The Shared functions can be used without an instance.
     ''' </summary>
     <Serializable()> _
      Friend Class MimeType
@@ -14,8 +14,8 @@ Namespace Util.Net
 
         ''' <summary>
         ''' Set only by the constructor, after its checks pass, so it is non-Nothing with a
-        ''' non-empty extension until Dispose clears it. Extension, gz and MimeTypes read it without
-        ''' a Nothing check, so use them only before Dispose.
+        ''' non-empty extension until Dispose clears it. Extension, CadenaMime and MimeTypes read it
+        ''' without a Nothing check, so use them only before Dispose.
         ''' </summary>
         Private campoNombreFicheroFileInfo As System.IO.FileInfo = Nothing
         ''' <summary>
@@ -92,7 +92,7 @@ Namespace Util.Net
         ''' <summary>
         ''' Rejects Nothing and files without an extension up front. It does not check that the
         ''' extension is in the table. An unknown extension only surfaces later, as a
-        ''' FormatException from gz or MimeTypes.
+        ''' FormatException from CadenaMime or MimeTypes.
         ''' </summary>
         Public Sub New(ByVal paramNombreFicheroFileInfo As System.IO.FileInfo)
             If paramNombreFicheroFileInfo Is Nothing Then
@@ -137,7 +137,7 @@ Namespace Util.Net
         ''' when the extension is not in the table. The bare Throw passes the original exception on
         ''' with its stack trace intact.
         ''' </summary>
-        Public ReadOnly Property gz() As String
+        Public ReadOnly Property CadenaMime() As String
             Get
                 Try
                     Return GetMimeType(campoNombreFicheroFileInfo)
@@ -183,7 +183,6 @@ Namespace Util.Net
             If fichero Is Nothing Then
                 Throw New ArgumentNullException("fichero", "El fichero ( el objeto System.IO.FileInfo) tiene un valor [Nothing].")
             End If
-            Dim listaMimeType As New System.Collections.Generic.List(Of MimeTypeVO)
             Return GetMimeTypes(fichero).Item(0).CadenaMime
         End Function
 
@@ -228,8 +227,8 @@ Namespace Util.Net
                 End If
             Next i
 
-            ' An unmatched extension is an error here, not an empty list. Callers of gz, MimeTypes
-            ' and GetMimeType must be ready for FormatException.
+            ' An unmatched extension is an error here, not an empty list. Callers of CadenaMime,
+            ' MimeTypes and GetMimeType must be ready for FormatException.
             If Not encontrado Then
                 Throw New FormatException("Nombre de fichero proporcionado " & System.Environment.NewLine & _
                                           "[" & fichero.FullName & "]," & System.Environment.NewLine & _
