@@ -156,8 +156,8 @@ Public Class WindowPrincipal
     ''' because ItemsSource may be a sorted sequence. Items not found (-1) are skipped.
     ''' </summary>
     Private Sub MyListBox_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
-        Dim campoListBox As ListBox = CType(sender, ListBox)
-        If campoListBox IsNot Nothing Then
+        Dim listBoxEmisor As ListBox = CType(sender, ListBox)
+        If listBoxEmisor IsNot Nothing Then
             ' deseleccionamos todo
             For Each objStringImagen As StringImagen In Me.campoColeccionFotos
                 objStringImagen.IsSelected = False
@@ -181,12 +181,12 @@ Public Class WindowPrincipal
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub image_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs)
-        Dim campoListBox As ListBox = CType(sender, ListBox)
-        If campoListBox IsNot Nothing Then
+        Dim listBoxEmisor As ListBox = CType(sender, ListBox)
+        If listBoxEmisor IsNot Nothing Then
             ' With no SelectedValuePath, SelectedValue is the selected item itself. In extended
             ' selection it is the first one selected. A double-click with nothing selected opens
             ' nothing.
-            Dim objStringFoto As StringImagen = CType(campoListBox.SelectedValue, StringImagen)
+            Dim objStringFoto As StringImagen = CType(listBoxEmisor.SelectedValue, StringImagen)
             If objStringFoto IsNot Nothing Then
                 Dim windowVisorImagen As New WindowVisorImagenDialog
                 windowVisorImagen.ShowDialog(objStringFoto)
@@ -446,10 +446,10 @@ Public Class WindowPrincipal
         ' chooses the size by the button's Name, so the Case strings must match the x:Name values
         ' in the XAML or the Else branch throws.
         If sender IsNot Nothing AndAlso e IsNot Nothing Then
-            Dim campoRadioButton As RadioButton = CType(sender, RadioButton)
-            If campoRadioButton IsNot Nothing Then
+            Dim radioButtonEmisor As RadioButton = CType(sender, RadioButton)
+            If radioButtonEmisor IsNot Nothing Then
 
-                Select Case campoRadioButton.Name
+                Select Case radioButtonEmisor.Name
                     Case "RadioButtonTamaño01"
                         Me.ZTamañoPixelsMiniatura = 84
                     Case "RadioButtonTamaño02"
@@ -497,10 +497,10 @@ Public Class WindowPrincipal
 
         If sender IsNot Nothing AndAlso e IsNot Nothing Then
 
-            Dim campoRadioButton As RadioButton = CType(sender, RadioButton)
-            If campoRadioButton IsNot Nothing Then
+            Dim radioButtonEmisor As RadioButton = CType(sender, RadioButton)
+            If radioButtonEmisor IsNot Nothing Then
 
-                Select Case campoRadioButton.Name
+                Select Case radioButtonEmisor.Name
                     Case "RadioButtonMenuOrdenarPorAscendente"
                         Me.ZSortOrder = SortOrder.Ascending
                     Case "RadioButtonMenuOrdenarPorDescendente"
@@ -510,12 +510,10 @@ Public Class WindowPrincipal
                 End Select
 
                 'aplicar
-                Dim arrayOActualFotos As IEnumerable(Of StringImagen) = _
-                    FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, Me.ZOrdenarPor, Me.ZSortOrder)
-
                 ' The list box now shows the sorted sequence rather than the collection.
                 ' SelectionChanged still maps items back through IndexOf.
-                Me.MyListBoxFotos.ItemsSource = arrayOActualFotos
+                Me.MyListBoxFotos.ItemsSource =
+                    FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, Me.ZOrdenarPor, Me.ZSortOrder)
 
             End If
         End If
@@ -543,10 +541,10 @@ Public Class WindowPrincipal
         Me.ZOrdenarPor = OrdenarFotosPorE.None
         If sender IsNot Nothing AndAlso e IsNot Nothing Then
 
-            Dim campoRadioButton As RadioButton = CType(sender, RadioButton)
-            If campoRadioButton IsNot Nothing Then
+            Dim radioButtonEmisor As RadioButton = CType(sender, RadioButton)
+            If radioButtonEmisor IsNot Nothing Then
 
-                Select Case campoRadioButton.Name
+                Select Case radioButtonEmisor.Name
 
                     Case "RadioButtonMenuOrdenarPorNombreArchivo"
                         Me.ZOrdenarPor = OrdenarFotosPorE.SoloElNombre
@@ -596,11 +594,9 @@ Public Class WindowPrincipal
                 End Select
 
                 'aplicar
-                Dim arrayOActualFotos As IEnumerable(Of StringImagen) = _
-                    FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, Me.ZOrdenarPor, Me.ZSortOrder)
-
                 ' Re-sorts with the new criterion and the current ZSortOrder.
-                Me.MyListBoxFotos.ItemsSource = arrayOActualFotos
+                Me.MyListBoxFotos.ItemsSource =
+                    FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, Me.ZOrdenarPor, Me.ZSortOrder)
             End If
         End If
     End Sub

@@ -134,9 +134,9 @@ Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandle
         Get
             Return campoExifEquipoFabricante
         End Get
-        Set(paramnExifEquipoFabricament As String)
-            If String.Equals(campoExifEquipoFabricante, paramnExifEquipoFabricament) = False Then
-                campoExifEquipoFabricante = paramnExifEquipoFabricament
+        Set(paramExifEquipoFabricante As String)
+            If String.Equals(campoExifEquipoFabricante, paramExifEquipoFabricante) = False Then
+                campoExifEquipoFabricante = paramExifEquipoFabricante
                 Me.OnPropertyChanged()
             End If
         End Set

@@ -69,10 +69,10 @@ Friend NotInheritable Class UtilCopiaNombreDeFicheros
           ' A missing ")" or "()" with no digits between them ends here.
           If posicionFinal <= posicionInicio Then Throw New ArgumentException(String.Format(CultureInfo.CurrentCulture, "El nombre del fichero [{0}] tiene un formato extraño (Zona=2)", nombreFichero.FullName), "nombreFichero")
           Dim nombreInicio As String = nombreSinExtension.Substring(0, posicionInicio)
-          Dim numeroSpring As String = nombreSinExtension.Substring(posicionInicio, posicionFinal - posicionInicio)
+          Dim numeroString As String = nombreSinExtension.Substring(posicionInicio, posicionFinal - posicionInicio)
           Dim nombreFinal As String = nombreSinExtension.Substring(posicionFinal, nombreSinExtension.Length - posicionFinal)
           Dim numero As Int32
-          If Int32.TryParse(numeroSpring, numero) Then
+          If Int32.TryParse(numeroString, numero) Then
             numero += 1
             ' The number is rewritten without padding: "(02)" becomes "(3)".
             nombreSinExtension = String.Format(CultureInfo.CurrentCulture, "{0}{1}{2}", nombreInicio, numero.ToString(CultureInfo.CurrentCulture), nombreFinal)

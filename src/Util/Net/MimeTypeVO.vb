@@ -56,7 +56,7 @@ Namespace Util.Net
             Get
                 ' Nothing, blank or slash-less strings all give an empty string, so callers never
                 ' receive Nothing from this property.
-                Dim campoRetorno As String = String.Empty
+                Dim valorRetorno As String = String.Empty
 
                 'Primero chequeamos que no hay ninguna anormalidad
                 If Not String.IsNullOrWhiteSpace(CadenaMime) Then
@@ -67,10 +67,10 @@ Namespace Util.Net
                     ' index 5, so Substring(0, 5) gives "image".
                     indexBarra = CadenaMime.IndexOf("/") 'Por si viene algún valor raro. Image/wdp
                     If (indexBarra <> -1) Then
-                        campoRetorno = CadenaMime.Substring(0, indexBarra)
+                        valorRetorno = CadenaMime.Substring(0, indexBarra)
                     End If
                 End If
-                Return campoRetorno
+                Return valorRetorno
             End Get
 
         End Property
@@ -80,7 +80,7 @@ Namespace Util.Net
         ''' </summary>
         Public ReadOnly Property SubTipoMime As String
             Get
-                Dim campoRetorno As String = String.Empty
+                Dim valorRetorno As String = String.Empty
                 'Primero chequeamos que no hay ninguna anormalidad
                 If Not String.IsNullOrWhiteSpace(CadenaMime) Then
                     'Este debe tener una barra (/)
@@ -89,10 +89,10 @@ Namespace Util.Net
                     If (indexBarra <> -1) Then
                         ' For example, "image/jpeg" has length 10 and its slash at 5, so
                         ' Substring(6, 4) gives "jpeg". A trailing slash gives an empty subtype.
-                        campoRetorno = CadenaMime.Substring(indexBarra + 1, CadenaMime.Length - indexBarra - 1)
+                        valorRetorno = CadenaMime.Substring(indexBarra + 1, CadenaMime.Length - indexBarra - 1)
                     End If
                 End If
-                Return campoRetorno
+                Return valorRetorno
             End Get
         End Property
 
