@@ -111,7 +111,7 @@ Public Class GetVersionInfo
         ' build number uses. Build 6000 gives 2016/06/05. A hand-typed Build gives whatever date
         ' that count lands on, and an undefined Build (-1) gives 1999/12/31.
         Dim fechPr = New Date(2000, 1, 1)
-        Dim ddiass = CInt(vers.Build) ' se le montan los días al 1/1/2000
+        Dim ddiass = vers.Build ' se le montan los días al 1/1/2000
         Dim fc = fechPr.AddDays(ddiass)
 
 #End Region

@@ -15,7 +15,7 @@ Public Class InternetProcessStartUrlCommnad
                 If (Not String.IsNullOrWhiteSpace(s)) Then
                     ' Only a non-blank string is required here. The URI check lives in
                     ' cmdCanExecute.
-                    Process.Start(DirectCast(s, String), Nothing)
+                    Process.Start(s, Nothing)
                 End If
             End If
         End If

@@ -256,7 +256,7 @@ Public Class MetadatosExif
                     ' Decimal, which keeps at most 15 significant digits. Example: 28/10 becomes
                     ' 2.8 and shows as "F/ 2.8", with a space after the slash. A zero denominator
                     ' gives Infinity or NaN, and Convert.ToDecimal then throws OverflowException.
-                    Dim dn As Decimal = Convert.ToDecimal(CType(val.Numerador, Double) / CType(val.Denominador, Double))
+                    Dim dn As Decimal = Convert.ToDecimal(val.Numerador / val.Denominador)
                     Return New ExifTag(33437, "Exif.Image.FNumber", "Apertura del diafragma", "F/ " & dn.ToString)
                 Else
                     Return ExifTag.Empty()
@@ -345,7 +345,7 @@ Public Class MetadatosExif
                     ' ShutterSpeedValue is an APEX value; the exposure time is 1/2^Tv, so only the
                     ' denominator is computed and then rounded to a whole number. Example: Tv
                     ' 6.643 gives 2^6.643 ≈ 99.97, which rounds to 100 and shows as "1/100".
-                    Dim dn As Double = Math.Round(CType(Math.Pow(2, val.ToDouble), Double), 0)
+                    Dim dn As Double = Math.Round(Math.Pow(2, val.ToDouble), 0)
                     Return New ExifTag(37377, "Exif.Image.ShutterSpeedValue", "velocidad de obturación	", "1/" & dn.ToString)
                 End If
             End If
@@ -361,7 +361,7 @@ Public Class MetadatosExif
                     Dim val As New ValorExifURational(ui)
                     ' ApertureValue is an APEX value; the f-number is sqrt(2)^Av, rounded to two
                     ' decimals. Example: Av 5 gives 1.4142^5 ≈ 5.66. Av 4 gives exactly 4.
-                    Dim dn As Double = Math.Round(CType(Math.Pow(Math.Sqrt(2), val.ToDouble), Double), 2)
+                    Dim dn As Double = Math.Round(Math.Pow(Math.Sqrt(2), val.ToDouble), 2)
                     Return New ExifTag(37378, "Exif.Image.ApertureValue", "The lens aperture. ", dn.ToString)
                 End If
             End If
@@ -376,7 +376,7 @@ Public Class MetadatosExif
                     Dim ui As System.Int64 = CType(queried, System.Int64)
                     Dim val As New ValorExifRational(ui)
                     ' The value is signed and may be negative; it is rounded to four decimals.
-                    Dim dn As Double = Math.Round(CType(val.ToDouble, Double), 4)
+                    Dim dn As Double = Math.Round(val.ToDouble, 4)
                     Return New ExifTag(37379, "Exif.Image.BrightnessValue", "The value of brightness.", dn.ToString)
                 End If
             End If
@@ -392,7 +392,7 @@ Public Class MetadatosExif
                     Dim val As New ValorExifRational(ui)
                     ' Rounded to two decimals and shown with an " eV" suffix. Example: -2/3 shows
                     ' as "-0.67 eV".
-                    Dim dn As Double = Math.Round(CType(val.ToDouble, Double), 2)
+                    Dim dn As Double = Math.Round(val.ToDouble, 2)
                     Return New ExifTag(37380, "Exif.Image.ExposureBiasValue", "Compensación de exposición.", dn.ToString & " eV")
                 End If
             End If
@@ -408,7 +408,7 @@ Public Class MetadatosExif
                     Dim val As New ValorExifURational(ui)
                     ' Same APEX conversion as ApertureValue. Example: Av 3 gives 2.83, shown as
                     ' "F/2.83".
-                    Dim dn As Double = Math.Round(CType(Math.Pow(Math.Sqrt(2), val.ToDouble), Double), 2)
+                    Dim dn As Double = Math.Round(Math.Pow(Math.Sqrt(2), val.ToDouble), 2)
                     Return New ExifTag(37381, "Exif.Image.MaxApertureValue", "Apertura máxima de la lente.", "F/" & dn.ToString)
                 End If
             End If
@@ -564,7 +564,7 @@ Public Class MetadatosExif
                     Dim val As New ValorExifURational(ui)
                     ' Plain Double division, so a zero denominator gives Infinity or NaN text
                     ' rather than an exception. Example: 185/10 shows as "18.5 mm".
-                    Dim dn As Double = Convert.ToDouble(CType(val.Numerador, Double) / CType(val.Denominador, Double))
+                    Dim dn As Double = val.Numerador / val.Denominador
                     Return New ExifTag(37386, "Exif.Image.FocalLength", "Distancia focal en mm.", dn.ToString & " mm")
                 Else
                     Return ExifTag.Empty()
