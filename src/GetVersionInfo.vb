@@ -110,9 +110,7 @@ Public Class GetVersionInfo
         ' Build is read as a count of days after 1 January 2000, the same base the automatic "*"
         ' build number uses. Build 6000 gives 2016/06/05. A hand-typed Build gives whatever date
         ' that count lands on, and an undefined Build (-1) gives 1999/12/31.
-        Dim fechPr = New Date(2000, 1, 1)
-        Dim ddiass = vers.Build ' se le montan los días al 1/1/2000
-        Dim fc = fechPr.AddDays(ddiass)
+        Dim fc = New Date(2000, 1, 1).AddDays(vers.Build) ' se le montan los días al 1/1/2000
 
 #End Region
         ' Major and Minor: version 3.1.6000.20000 gives "3.1".
@@ -129,8 +127,7 @@ Public Class GetVersionInfo
         Get
             ' After Dispose the fields are Nothing, and String.Format writes them as empty text
             ' rather than failing.
-            Dim TituloCompleto = String.Format("{0} - Versión: {1} - Compilada: {2}", TituloVentana, VersionDosCifras, FechaCompilacion)
-            Return TituloCompleto
+            Return String.Format("{0} - Versión: {1} - Compilada: {2}", TituloVentana, VersionDosCifras, FechaCompilacion)
         End Get
     End Property
 

@@ -87,8 +87,7 @@ Public Class ImagenCalculaMiniatura
             Exit Sub
         End If
 
-        Dim paramNombreFicheroImagenFI As FileInfo = CType(parameter, FileInfo)
-        campoImagenMiniatura = GenerarImagen(paramNombreFicheroImagenFI)
+        campoImagenMiniatura = GenerarImagen(CType(parameter, FileInfo))
         If campoImagenMiniatura Is Nothing Then
             campoImagenMiniatura = campoImagenMiniaturaError
         End If
@@ -102,7 +101,6 @@ Public Class ImagenCalculaMiniatura
         ErrorReset()
 
         Try
-            campoNombreFicheroFileInfo = paramNombreFicheroImagenFI
             Dim biImg As BitmapImage = New BitmapImage()
             biImg.BeginInit()
             ' Only the width is set, so WPF keeps the aspect ratio and decodes just the
@@ -130,8 +128,7 @@ Public Class ImagenCalculaMiniatura
             ' Fixed width of 225, independent of TamañoImagen.
             biImg.DecodePixelWidth = 225
             biImg.CacheOption = BitmapCacheOption.OnLoad
-            Dim uriLocal As New System.Uri("pack://application:,,,/LayerModelo/ImagenMiniaturaError.png", UriKind.Absolute)
-            biImg.UriSource = uriLocal
+            biImg.UriSource = New System.Uri("pack://application:,,,/LayerModelo/ImagenMiniaturaError.png", UriKind.Absolute)
             biImg.EndInit()
 
             Return biImg

@@ -139,8 +139,7 @@ Public Class MetadatosExif
                 ' numerator and denominator. Any other stored type falls through to ExifTag.Empty
                 ' rather than throwing.
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     Dim dn As Double = val.ToDouble()
                     ' Convert.ToString uses the current culture, so the decimal separator depends
                     ' on the machine. Example: 72.5 shows as "72,5" under a Spanish culture. Keep
@@ -156,8 +155,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif:{uint=283}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     Dim dn As Double = val.ToDouble()
                     Return New ExifTag(283, "Exif.Image.YResolution", "Numero de pixels de resolución vertical ", Convert.ToString(dn))
                 End If
@@ -206,9 +204,7 @@ Public Class MetadatosExif
                 ' Date tags must be stored as a string, otherwise DirectCast throws
                 ' InvalidCastException. The parsing and the output format are left to
                 ' ValorExifStringFecha.
-                Dim stringRange As String = DirectCast(queried, String)
-                Dim EstructuraFecha As New ValorExifStringFecha(stringRange)
-                Return New ExifTag(306, "Exif.Image.DateTime", "Fecha y hora de creación de la imagen", EstructuraFecha.ToString())
+                Return New ExifTag(306, "Exif.Image.DateTime", "Fecha y hora de creación de la imagen", New ValorExifStringFecha(DirectCast(queried, String)).ToString())
             Else
                 Return ExifTag.Empty()
             End If
@@ -232,8 +228,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=33434}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' The rational's own ToString is used, so the format of the time text depends
                     ' on ValorExifURational.
                     Return New ExifTag(33434, "Exif.Image.ExposureTime", "Tiempo de exposición en segundos", val.ToString & " seg")
@@ -250,8 +245,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=33437}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' Numerador and Denominador are divided as Double and then converted to
                     ' Decimal, which keeps at most 15 significant digits. Example: 28/10 becomes
                     ' 2.8 and shows as "F/ 2.8", with a space after the slash. A zero denominator
@@ -313,9 +307,7 @@ Public Class MetadatosExif
         Get
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=36867}")
             If (Not queried Is Nothing) Then
-                Dim stringRange As String = DirectCast(queried, String)
-                Dim EstructuraFecha As New ValorExifStringFecha(stringRange)
-                Return New ExifTag(36867, "Exif.Image.DateTimeOriginal", "Fecha y hora de creación de la imagen original", EstructuraFecha.ToString())
+                Return New ExifTag(36867, "Exif.Image.DateTimeOriginal", "Fecha y hora de creación de la imagen original", New ValorExifStringFecha(DirectCast(queried, String)).ToString())
             Else
                 Return ExifTag.Empty()
             End If
@@ -325,9 +317,7 @@ Public Class MetadatosExif
         Get
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=36868}")
             If (Not queried Is Nothing) Then
-                Dim stringRange As String = DirectCast(queried, String)
-                Dim EstructuraFecha As New ValorExifStringFecha(stringRange)
-                Return New ExifTag(36868, "Exif.Image.CreateDate", "Fecha y hora de creación ", EstructuraFecha.ToString())
+                Return New ExifTag(36868, "Exif.Image.CreateDate", "Fecha y hora de creación ", New ValorExifStringFecha(DirectCast(queried, String)).ToString())
             Else
                 Return ExifTag.Empty()
             End If
@@ -340,8 +330,7 @@ Public Class MetadatosExif
                 ' Signed rationals arrive as Int64 and go through ValorExifRational. A UInt64 here
                 ' is not accepted and yields ExifTag.Empty.
                 If (queried.GetType() Is GetType(System.Int64)) Then
-                    Dim ui As System.Int64 = CType(queried, System.Int64)
-                    Dim val As New ValorExifRational(ui)
+                    Dim val As New ValorExifRational(CType(queried, System.Int64))
                     ' ShutterSpeedValue is an APEX value; the exposure time is 1/2^Tv, so only the
                     ' denominator is computed and then rounded to a whole number. Example: Tv
                     ' 6.643 gives 2^6.643 ≈ 99.97, which rounds to 100 and shows as "1/100".
@@ -357,8 +346,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37378}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' ApertureValue is an APEX value; the f-number is sqrt(2)^Av, rounded to two
                     ' decimals. Example: Av 5 gives 1.4142^5 ≈ 5.66. Av 4 gives exactly 4.
                     Dim dn As Double = Math.Round(Math.Pow(Math.Sqrt(2), val.ToDouble), 2)
@@ -373,8 +361,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37379}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.Int64)) Then
-                    Dim ui As System.Int64 = CType(queried, System.Int64)
-                    Dim val As New ValorExifRational(ui)
+                    Dim val As New ValorExifRational(CType(queried, System.Int64))
                     ' The value is signed and may be negative; it is rounded to four decimals.
                     Dim dn As Double = Math.Round(val.ToDouble, 4)
                     Return New ExifTag(37379, "Exif.Image.BrightnessValue", "The value of brightness.", dn.ToString)
@@ -388,8 +375,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37380}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.Int64)) Then
-                    Dim ui As System.Int64 = CType(queried, System.Int64)
-                    Dim val As New ValorExifRational(ui)
+                    Dim val As New ValorExifRational(CType(queried, System.Int64))
                     ' Rounded to two decimals and shown with an " eV" suffix. Example: -2/3 shows
                     ' as "-0.67 eV".
                     Dim dn As Double = Math.Round(val.ToDouble, 2)
@@ -404,8 +390,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37381}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' Same APEX conversion as ApertureValue. Example: Av 3 gives 2.83, shown as
                     ' "F/2.83".
                     Dim dn As Double = Math.Round(Math.Pow(Math.Sqrt(2), val.ToDouble), 2)
@@ -420,8 +405,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37382}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' Shown without rounding, as the plain quotient of the unsigned rational.
                     Dim dn As Double = val.ToDouble
                     Return New ExifTag(37382, "Exif.Image.SubjectDistance", "Distancia de toma.", dn.ToString)
@@ -560,8 +544,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=37386}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' Plain Double division, so a zero denominator gives Infinity or NaN text
                     ' rather than an exception. Example: 185/10 shows as "18.5 mm".
                     Dim dn As Double = val.Numerador / val.Denominador
@@ -775,8 +758,7 @@ Public Class MetadatosExif
             Dim queried As Object = QueryMetadata("/app1/ifd/exif/subifd:{uint=41988}")
             If (Not queried Is Nothing) Then
                 If (queried.GetType() Is GetType(System.UInt64)) Then
-                    Dim ui As System.UInt64 = CType(queried, System.UInt64)
-                    Dim val As New ValorExifURational(ui)
+                    Dim val As New ValorExifURational(CType(queried, System.UInt64))
                     ' Shown without rounding. Under the same culture rule as the other numbers,
                     ' 3/2 shows as "1.5".
                     Dim dn As Double = val.ToDouble

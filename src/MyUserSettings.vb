@@ -18,10 +18,9 @@ Public Class MyUserSettings
             ' The key must be exactly the property name. ApplicationSettingsBase registers each
             ' setting under the name of the property carrying the attributes, and an unknown key
             ' throws SettingsPropertyNotFoundException.
-            Dim retObj As Object = Me("WindowLeft")
             ' With the default "0", a user with no stored settings gets 0 for left, top, width and
             ' height alike, so a zero width or height means nothing has been saved yet.
-            Return Convert.ToDouble(retObj)
+            Return Convert.ToDouble(Me("WindowLeft"))
         End Get
         Set(ByVal value As Double)
             ' Assigning changes only the in-memory value. It reaches the per-user file when Save
@@ -39,8 +38,7 @@ Public Class MyUserSettings
     Global.System.Configuration.DefaultSettingValueAttribute("0")>
     Public Property WindowTop() As Double
         Get
-            Dim retObj As Object = Me("WindowTop")
-            Return Convert.ToDouble(retObj)
+            Return Convert.ToDouble(Me("WindowTop"))
         End Get
         Set(ByVal value As Double)
             Me("WindowTop") = value
@@ -56,8 +54,7 @@ Public Class MyUserSettings
     Global.System.Configuration.DefaultSettingValueAttribute("0")>
     Public Property WindowWidth() As Double
         Get
-            Dim retObj As Object = Me("WindowWidth")
-            Return Convert.ToDouble(retObj)
+            Return Convert.ToDouble(Me("WindowWidth"))
         End Get
         Set(ByVal value As Double)
             Me("WindowWidth") = value
@@ -73,8 +70,7 @@ Public Class MyUserSettings
     Global.System.Configuration.DefaultSettingValueAttribute("0")>
     Public Property WindowHeight() As Double
         Get
-            Dim retObj As Object = Me("WindowHeight")
-            Return Convert.ToDouble(retObj)
+            Return Convert.ToDouble(Me("WindowHeight"))
         End Get
         Set(ByVal value As Double)
             Me("WindowHeight") = value
@@ -91,8 +87,7 @@ Public Class MyUserSettings
         Get
             ' The default "False" keeps the window out of topmost mode until a different value has
             ' been saved.
-            Dim retObj As Object = Me("WindowTopMost")
-            Return Convert.ToBoolean(retObj)
+            Return Convert.ToBoolean(Me("WindowTopMost"))
         End Get
         Set(ByVal value As Boolean)
             Me("WindowTopMost") = value
@@ -107,8 +102,7 @@ Public Class MyUserSettings
     Global.System.Configuration.DefaultSettingValueAttribute("White")>
     Public Property WindowBackgroundColor() As System.Windows.Media.Color
         Get
-            Dim retObj As System.Windows.Media.Color = CType(Me("WindowBackgroundColor"), System.Windows.Media.Color)
-            Return retObj
+            Return CType(Me("WindowBackgroundColor"), System.Windows.Media.Color)
         End Get
         Set(ByVal value As System.Windows.Media.Color)
             Me("WindowBackgroundColor") = value
@@ -125,8 +119,7 @@ Public Class MyUserSettings
         Get
             ' When nothing is stored, the settings provider converts the default text "Normal"
             ' into WindowState.Normal.
-            Dim retObj As System.Windows.WindowState = CType(Me("WindowState"), System.Windows.WindowState)
-            Return retObj
+            Return CType(Me("WindowState"), System.Windows.WindowState)
         End Get
         Set(ByVal value As System.Windows.WindowState)
             Me("WindowState") = value
@@ -141,8 +134,7 @@ Public Class MyUserSettings
     Global.System.Configuration.DefaultSettingValueAttribute("10")>
     Public Property WindowFontSize() As Double
         Get
-            Dim retObj As Double = CType(Me("WindowFontSize"), Double)
-            Return retObj
+            Return CType(Me("WindowFontSize"), Double)
         End Get
         Set(ByVal value As Double)
             Me("WindowFontSize") = value

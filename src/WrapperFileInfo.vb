@@ -61,8 +61,7 @@ Public Class WrapperFileInfo
                 Return String.Empty
             End If
 
-            Dim strNombre = Me._objFileInfoContenido.Name
-            Return Path.GetFileNameWithoutExtension(strNombre)
+            Return Path.GetFileNameWithoutExtension(Me._objFileInfoContenido.Name)
         End Get
     End Property
 

@@ -11,13 +11,7 @@ Public Class StringToFileInfoConverter
   ''' reaches the caller unchanged.
   ''' </summary>
   Public Shared Function Convert(ByVal paramNombreFicheroString As String) As FileInfo
-    Dim valorRetornado As FileInfo = Nothing
-    Try
-      valorRetornado = New FileInfo(paramNombreFicheroString)
-    Catch ex As Exception
-      Throw
-    End Try
-    Return valorRetornado
+    Return New FileInfo(paramNombreFicheroString)
   End Function
 
   Public Shared Function ConvertBack(ByVal paramNombreFicheroFileInfo As FileInfo) As String

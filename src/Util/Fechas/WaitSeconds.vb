@@ -162,8 +162,7 @@ Public Class WaitSeconds
   Public Function CanExecute(parameter As Object) As Boolean Implements ICommand.CanExecute
     Try
       Dim result As Boolean = False
-      Dim newValue As Double = 0.0
-      newValue = ConvertirValorObjetoEnDouble(parameter)
+      Dim newValue As Double = ConvertirValorObjetoEnDouble(parameter)
       ' Only answers for the parameter: the configured wait is left as it is. A negative or
       ' Nothing parameter just makes the result False.
       If ConvertirPeriodoEsperaEnMilisegundos(newValue) > 0 Then

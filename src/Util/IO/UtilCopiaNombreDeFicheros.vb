@@ -32,10 +32,8 @@ Friend NotInheritable Class UtilCopiaNombreDeFicheros
     Dim directorio As String = String.Empty
     Dim nombreSinExtension As String = String.Empty
     Dim extension As String = String.Empty
-    Dim ficheroSiguiente As FileInfo = Nothing
+    Dim ficheroSiguiente As FileInfo = nombreFichero
     Dim contador As Int32 = 0
-    ficheroSiguiente = nombreFichero
-    contador = 0
     ' Each pass builds the next candidate from the previous one, not from the original name.
     Do While ficheroSiguiente.Exists OrElse contador = 0
       contador += 1

@@ -169,13 +169,9 @@ Namespace Util.Interfaces
 
 		Public ReadOnly Property ErrorDescripcionMultilineaToInfomes As String
 			Get
-				Dim cadenaRetorno As String
-
 				' Returned unchanged. It may be Nothing after Dispose or after a Nothing
 				' description was passed in.
-				cadenaRetorno = campoErrorDescripcionMultilinea
-
-				Return cadenaRetorno
+				Return campoErrorDescripcionMultilinea
 			End Get
 		End Property
 

@@ -12,8 +12,7 @@ Namespace Util.Lanzar
         ''' A message box is shown only on failure. A successful launch shows nothing.
         ''' </summary>
         Public Shared Sub InformarDeUnBug()
-            Dim informe As New ValidationResult(True, String.Empty)
-            informe = MensajeCorreoElectronico()
+            Dim informe As ValidationResult = MensajeCorreoElectronico()
             If (informe.IsValid = False) Then
                 Dim mensaje As String = CStr(informe.ErrorContent)
                 Dim titulo As String = "Problemas en el proceso de informar de un error o sugerencia"
@@ -39,10 +38,9 @@ Namespace Util.Lanzar
                 Dim correoDestinatario As String = "mailto:administrador@correo.example"
                 Dim correoAsunto As String = String.Format("[BUG/Mejora] - {0}  {1}", titulo, version)
                 Dim correoCuerpo As String = "Escribe aquí cual es el problema o la sugerencia" + Environment.NewLine + Environment.NewLine
-                Dim correo As String = String.Empty
                 ' This builds a mailto URI with subject and body as percent-encoded query fields.
                 ' Process.Start hands it to the default mail handler.
-                correo = String.Format("{0}?subject={1}&body={2}", correoDestinatario, Uri.EscapeDataString(correoAsunto), Uri.EscapeDataString(correoCuerpo))
+                Dim correo As String = String.Format("{0}?subject={1}&body={2}", correoDestinatario, Uri.EscapeDataString(correoAsunto), Uri.EscapeDataString(correoCuerpo))
                 'Preguntar si hay conexión con Internet
                 '.Para generar un mailTo dentro del Software capturamos una Exception si NO hubiese programa
                 Dim myCheck As New Microsoft.VisualBasic.Devices.Network

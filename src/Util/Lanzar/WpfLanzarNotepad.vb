@@ -153,12 +153,7 @@ Namespace Util.Lanzar
         ''' </remarks>
         Public Shared Function MostarTextoToNotePad(ByVal unTexto As String) As ValidationResult
 
-            Dim fileTemporal As System.IO.FileInfo = Nothing
-
-            Dim rc As ValidationResult = _
-                New ValidationResult(True, Nothing)
-
-            fileTemporal = New System.IO.FileInfo _
+            Dim fileTemporal As New System.IO.FileInfo _
              (System.IO.Path.GetTempFileName)
 
             Dim borrarDirectorioAlFinal As Boolean = False
@@ -177,7 +172,7 @@ Namespace Util.Lanzar
             End Using
 
             ''Cargamos el fichero
-            rc = WpfLanzarNotepad.TryLanzarNotepad(fileTemporal)
+            Dim rc As ValidationResult = WpfLanzarNotepad.TryLanzarNotepad(fileTemporal)
 
             ''Esperamos 2 segundos. Sé que es absurdo pero lo hacemos para que nos de tiempo a
             ''Cargar el fichero.

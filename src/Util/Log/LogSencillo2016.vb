@@ -236,20 +236,15 @@ Namespace Util.Log
             End If
 
 
-            Dim directorioDestino As String = String.Empty
-
-
             ' Obtener el directorio de ejecución del programa
-            Dim Pr As Assembly = Nothing
             ' This is the assembly containing this class, so the log lives beside that file.
-            Pr = System.Reflection.Assembly.GetExecutingAssembly()
+            Dim Pr As Assembly = System.Reflection.Assembly.GetExecutingAssembly()
 
             ' Obtener la información del Assembly (para sacar las DLL)
             Dim AssemblyFi As New FileInfo(Pr.Location)
 
             ' Obtener la versión del fichero
-            Dim Fvi As FileVersionInfo = Nothing
-            Fvi = System.Diagnostics.FileVersionInfo.GetVersionInfo(Pr.Location)
+            Dim Fvi As FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(Pr.Location)
 
             ' Obtener el nombre del fichero
             ' se lo quito, por si llevara extension que no se la lleve
@@ -260,9 +255,7 @@ Namespace Util.Log
 
 
             ' Pasar la información
-            Dim directorioDato As String = String.Empty
-
-            directorioDato = AssemblyFi.DirectoryName
+            Dim directorioDato As String = AssemblyFi.DirectoryName
             directorioDato = Path.Combine(directorioDato, "DatosPrograma")
 
             Dim directorioVersion As String = String.Format(CultureInfo.CurrentCulture,
@@ -280,11 +273,8 @@ Namespace Util.Log
             End If
 
 
-            ' Componer el todo el nombre
-            Dim NombreComple As String = Path.Combine(directorioDato, nombreFicheroLog)
-
-            ' Mandar el nombre
-            Return New FileInfo(NombreComple)
+            ' Componer el todo el nombre y mandarlo
+            Return New FileInfo(Path.Combine(directorioDato, nombreFicheroLog))
         End Function
 
 #End Region

@@ -37,11 +37,10 @@ Namespace Util.Net
         ''' </summary>
         Public Shared ReadOnly Property ProductName() As String
             Get
-                Dim asm As System.Reflection.MethodBase = System.Reflection.MethodBase.GetCurrentMethod()
                 ' GetCurrentMethod returns this getter, whose DeclaringType is this class, so the
                 ' value is the class name. It is passed to the base constructor to tag logged
                 ' errors.
-                Return asm.DeclaringType.Name
+                Return System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
             End Get
         End Property
 
@@ -367,12 +366,10 @@ Namespace Util.Net
             ' are ignored silently. The outcome is read afterwards through IsImagen and ToInforme.
             If (Me.CanExecute(parameter) = True) Then
                 If (parameter.GetType() Is GetType(String)) Then
-                    Dim nombreFicheroString As String = CStr(parameter)
-                    Me.CompruebaSiEsUnaImagen(nombreFicheroString)
+                    Me.CompruebaSiEsUnaImagen(CStr(parameter))
                 End If
                 If (parameter.GetType() Is GetType(FileInfo)) Then
-                    Dim objFileInfo As FileInfo = DirectCast(parameter, FileInfo)
-                    Me.CompruebaSiEsUnaImagen(objFileInfo)
+                    Me.CompruebaSiEsUnaImagen(DirectCast(parameter, FileInfo))
                 End If
             End If
         End Sub

@@ -31,8 +31,7 @@ Namespace Util.Rules
         ''' </summary>
         Public Shared ReadOnly Property ProductName() As String
             Get
-                Dim asm As System.Reflection.MethodBase = System.Reflection.MethodBase.GetCurrentMethod()
-                Return asm.DeclaringType.Name
+                Return System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
             End Get
         End Property
 
@@ -135,7 +134,6 @@ Namespace Util.Rules
             ' earlier call.
             Me.NombreFicheroFileInfo = Nothing
             Me.NombreFicheroString = String.Empty
-            Dim tempBooleanRetorno As Boolean = False
 
             ' Nothing and blank names are both logged with the ArgumentNullException key and
             ' return IsValid without touching the disk.
@@ -245,7 +243,7 @@ Namespace Util.Rules
             End Try
             ' The return value is always False. Callers read the outcome from IsFileInfo and the
             ' stored file.
-            Return tempBooleanRetorno
+            Return False
             'FIN. Esta es mi comprobación.
         End Function
 
@@ -303,8 +301,7 @@ Namespace Util.Rules
             If (Me.CanExecute(parameter)) Then
                 ' CStr applies Visual Basic conversion rules, so a non-string parameter must be
                 ' convertible to String or the cast throws.
-                Dim nombreFicheroString As String = CStr(parameter)
-                Me.CompruebaSiEsUnFileInfo(nombreFicheroString)
+                Me.CompruebaSiEsUnFileInfo(CStr(parameter))
             End If
         End Sub
 

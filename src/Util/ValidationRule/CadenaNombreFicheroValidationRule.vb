@@ -70,7 +70,6 @@ Namespace Util.ValidationRule
 
                 ' Obtener el nombre del directorio (el resto del nombre)
                 Dim directorio As String = Path.GetDirectoryName(FileName)
-                Path.GetFileNameWithoutExtension(FileName)
                 ' Obtener el nombre del fichero solo (Sin el Directorio)
                 Dim NombreDeFichero As String = Path.GetFileNameWithoutExtension(FileName)
                 ' Obtener la extensión del fichero
