@@ -30,18 +30,14 @@ Public Class WindowVisorImagenDialog
     End Sub
 
     Public Overloads Sub ShowDialog(ByVal unaImagen As LayerModelo.StringImagen)
-        Dim uri As Uri = Nothing
-        uri = New Uri(unaImagen.NombreFicheroString, System.UriKind.RelativeOrAbsolute)
-
         Dim bitmapImage As BitmapImage = New BitmapImage
         bitmapImage.BeginInit()
-        bitmapImage.UriSource = uri
+        bitmapImage.UriSource = New Uri(unaImagen.NombreFicheroString, System.UriKind.RelativeOrAbsolute)
         ' OnLoad reads the whole file at EndInit, so the file is not held open while the dialog
         ' shows.
         bitmapImage.CacheOption = BitmapCacheOption.OnLoad
         bitmapImage.EndInit()
         Me.imageMostrada.Source = bitmapImage
-        bitmapImage = Nothing
         WindowState = WindowState.Maximized
         MyBase.ShowDialog()
     End Sub

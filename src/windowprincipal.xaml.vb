@@ -136,9 +136,7 @@ Public Class WindowPrincipal
     Private Sub CloseVentanaEspera(Optional miliSegundosEspera As Double = 0.0)
         If Me._objWinEspera IsNot Nothing Then
             If miliSegundosEspera > 0.0 Then
-                Dim dtHoraFin As New DateTime
-                dtHoraFin = DateTime.Now
-                dtHoraFin = dtHoraFin.AddMilliseconds(miliSegundosEspera)
+                Dim dtHoraFin As DateTime = DateTime.Now.AddMilliseconds(miliSegundosEspera)
                 Do While DateTime.Now < dtHoraFin
                 Loop
             End If
@@ -606,10 +604,8 @@ Public Class WindowPrincipal
     ''' are left unchanged.
     ''' </summary>
     Private Sub BotonOrdenarPorExifFechaTomaCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
-        Dim arrayOrdenadoPorExifFechaToma As IEnumerable(Of StringImagen) = _
-            FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, _
+        Me.MyListBoxFotos.ItemsSource = FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, _
                                                  OrdenarFotosPorE.ExifFechaTomaImagen, SortOrder.Ascending)
-        Me.MyListBoxFotos.ItemsSource = arrayOrdenadoPorExifFechaToma
     End Sub
 
     Private Sub BotonOrdenarPorExifFechaTomaCmd_CanExecute(sender As Object, e As CanExecuteRoutedEventArgs)
@@ -696,11 +692,10 @@ Public Class WindowPrincipal
         dialogCambioNombre = Nothing
 
         ' ordenamos
-        Dim arrayOrdenadoPorExifFechaToma As IEnumerable(Of StringImagen) = _
-            FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, OrdenarFotosPorE.ExifFechaTomaImagen, SortOrder.Ascending)
         ' After renaming, the view is always re-sorted by EXIF capture date ascending, whatever
         ' criterion is chosen in the menu.
-        Me.MyListBoxFotos.ItemsSource = arrayOrdenadoPorExifFechaToma
+        Me.MyListBoxFotos.ItemsSource =
+            FabricaOrdenacionesColeccion.Ordenar(Me.campoColeccionFotos, OrdenarFotosPorE.ExifFechaTomaImagen, SortOrder.Ascending)
 
         'Fin espera
         CloseVentanaEspera()
