@@ -59,17 +59,14 @@ Public Class UC_StatusBar
 
     Private Function ResetTextoBarra() As String
         Dim zFormatProvider As IFormatProvider = CultureInfo.CurrentCulture
-        Dim _value As String = String.Empty
         Using zWorking As New StringWriter(zFormatProvider)
             ' Once the clock passes the creation year, the notice shows the range "creation -
             ' current year". In the creation year itself, or if the clock is set earlier, only the
             ' single year is shown.
             If Date.Now.Year > Me.ZAñoCreacion Then
-                _value = " © Pedro 'pq99' Ruiz Lago {0} - {1} "
-                zWorking.Write(_value, Me.ZAñoCreacion.ToString(zFormatProvider), Date.Now.Year.ToString(zFormatProvider))
+                zWorking.Write(" © Pedro 'pq99' Ruiz Lago {0} - {1} ", Me.ZAñoCreacion.ToString(zFormatProvider), Date.Now.Year.ToString(zFormatProvider))
             Else
-                _value = " © Pedro 'pq99' Ruiz Lago {0} "
-                zWorking.Write(_value, Me.ZAñoCreacion.ToString(zFormatProvider))
+                zWorking.Write(" © Pedro 'pq99' Ruiz Lago {0} ", Me.ZAñoCreacion.ToString(zFormatProvider))
             End If
             zWorking.Flush()
             Return zWorking.ToString
