@@ -254,8 +254,6 @@ Namespace Util.Interfaces
 			Me.ErrorDescripcionMultilinea = paramDatosBaseParaINotifyDataErrorInfo.ErrorDescripcionMultilinea
 			Me.ErrorDescripcionCorta = paramDatosBaseParaINotifyDataErrorInfo.ErrorDescripcionCorta
 			Me.IsValid = paramDatosBaseParaINotifyDataErrorInfo.IsValid
-
-			Return
 		End Sub
 
 
@@ -482,8 +480,6 @@ Namespace Util.Interfaces
 			Me.ErrorDescripcionCorta = paramDescripcionCortaDelError
 			Me.IsValid = paramIsValid
 			RaiseEvent ErrorsChanged(Me, New DataErrorsChangedEventArgs(paramClaveDelError.ToString))
-
-			Return
 		End Sub
 
 		''' <summary>
